@@ -1,0 +1,37 @@
+Public Class ClaveDeServicioTecnico
+
+	''' <summary>
+	''' Never reset to False, so once set it stays True for the life of this instance.
+	''' </summary>
+	Private pass_ok As Boolean
+
+    ''' <summary>
+    ''' Al hacer clic en el botón cancelar ocultamos la clave de servicio
+    ''' </summary>
+    Private Sub buttonCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonCancelar.Click
+        ' Hide, not Close, keeps the instance alive for GetPassOk; pass_ok is left unchanged.
+        Me.Hide()
+    End Sub
+
+    ''' <summary>
+    ''' Establecemos si el código de seguridad es el adecuado
+    ''' </summary>
+	Public Function GetPassOk() As Boolean
+		Return pass_ok
+    End Function
+
+    ''' <summary>
+    ''' Cuando clicamos en aceptar verificamos si la clave ha sido ingresada
+    ''' correctamente y vemos si proseguimos o no.
+    ''' </summary>
+    Private Sub buttonAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAceptar.Click
+        ' Exact, case-sensitive comparison.
+        If (maskedTextBox1.Text.Equals("servicio")) Then
+            pass_ok = True
+            Me.Hide()
+        Else
+            MessageBox.Show("El password ingresado es incorrecto.", "Error de verificación.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+        End If
+    End Sub
+
+End Class
