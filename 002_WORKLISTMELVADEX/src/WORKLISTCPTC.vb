@@ -27,7 +27,7 @@ Partial Public Class WORKLISTCPTC
         conectarse()
         ' WORKLIST is emptied on every start, so the table only holds rows from this session's
         ' queries.
-        Dim comm2 As New OleDbCommand("DELETE FROM WORKLIST")
+        Dim comm2 As New OdbcCommand("DELETE FROM WORKLIST")
         comm2.Connection = conn
 
         comm2.ExecuteNonQuery()
@@ -225,7 +225,7 @@ Partial Public Class WORKLISTCPTC
                     write.WriteLine("Medico: " & NombreMedico)
                     write.WriteLine("Tipo de Estudio: " & NombreNumDoc)
 
-                    ' OLE DB binds "?" markers by position, not by name, so the AddWithValue calls
+                    ' ODBC binds "?" markers by position, not by name, so the AddWithValue calls
                     ' must stay in the column order of the INSERT; the "@" names are ignored.
                     ' Prefixing "" turns a Nothing value into an empty string.
                     cmd.CommandText = consulta
@@ -337,6 +337,14 @@ Partial Public Class WORKLISTCPTC
         End If
     End Sub
 
+    ''' <summary>
+    ''' PostgreSQL names the columns in lower case and Mono finds grid columns by name with case, so
+    ''' each generated column takes the upper-case name that the code uses.
+    ''' </summary>
+    Private Sub Worklist_ColumnAdded(ByVal sender As Object, ByVal e As DataGridViewColumnEventArgs) Handles Worklist.ColumnAdded
+        e.Column.Name = e.Column.Name.ToUpper
+    End Sub
+
     Private Sub BorrarFondo()
 
         With Worklist
@@ -347,7 +355,7 @@ Partial Public Class WORKLISTCPTC
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim comm2 As New OleDbCommand("DELETE FROM WORKLIST")
+        Dim comm2 As New OdbcCommand("DELETE FROM WORKLIST")
         comm2.Connection = conn
         comm2.ExecuteNonQuery()
 
@@ -591,13 +599,13 @@ Partial Public Class WORKLISTCPTC
     Private Sub LlenaGrid()
 
         Dim ds As DataSet
-        Dim da As OleDbDataAdapter
+        Dim da As OdbcDataAdapter
         ds = New DataSet
         Dim dt As New DataTable
 
 
         Dim str As String = " SELECT NOMBRE,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,TIPOESTUDIO FROM WORKLIST"
-        da = New OleDbDataAdapter(str, conn)
+        da = New OdbcDataAdapter(str, conn)
 
         ds.Tables.Add("tabla")
 
@@ -640,7 +648,7 @@ Partial Public Class WORKLISTCPTC
     Private Sub LlenaGridFiltrado()
 
         Dim ds As DataSet
-        Dim da As OleDbDataAdapter
+        Dim da As OdbcDataAdapter
         ds = New DataSet
         Dim dt As New DataTable
 
@@ -654,7 +662,7 @@ Partial Public Class WORKLISTCPTC
 
         ' Parameters bind by position, so the five AddWithValue calls must follow the order of the
         ' "?" markers.
-        da = New OleDbDataAdapter(str, conn)
+        da = New OdbcDataAdapter(str, conn)
         ' Each filter is a prefix: "%" is appended, so an empty box matches any value. The three
         ' study type filters are ORed, then ANDed with name and physician.
         da.SelectCommand.Parameters.AddWithValue("@NOMBRE", TextBoxFiltroNombre.Text & "%")

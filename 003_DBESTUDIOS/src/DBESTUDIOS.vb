@@ -46,7 +46,7 @@ Public Class DBESTUDIOS
 
         ' The table is rebuilt from the folders on every start, so nothing in ESTUDIOS survives
         ' between runs.
-        Dim MyCommand As New OleDbCommand("DELETE FROM ESTUDIOS", conn)
+        Dim MyCommand As New OdbcCommand("DELETE FROM ESTUDIOS", conn)
         MyCommand.ExecuteNonQuery()
         ' DirBase is set here and must be read before ListarDir. Its first line is used as-is and
         ' must end with "\".
@@ -59,7 +59,7 @@ Public Class DBESTUDIOS
 
 
     Private Sub LlenaGrid()
-        Dim SGBD_OleDB As OleDbDataAdapter
+        Dim SGBD_OleDB As OdbcDataAdapter
         Dim DS As New DataSet
         Dim DT As New DataTable
         Dim sSQL As String
@@ -69,7 +69,7 @@ Public Class DBESTUDIOS
         sSQL = " SELECT NOMBRE,EDAD,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,OBRASOCIAL,TIPOESTUDIO,FECHAEST,ALMACEN,BORRAR FROM ESTUDIOS"
 
 
-        SGBD_OleDB = New OleDbDataAdapter(sSQL, conn)
+        SGBD_OleDB = New OdbcDataAdapter(sSQL, conn)
         DS.Tables.Add("tabla")
         ' (3) EJECUTAMOS LA CONSULTA Y MOSTRAMOS LOS RESULTADOS...
         SGBD_OleDB.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
@@ -148,15 +148,22 @@ Public Class DBESTUDIOS
 
         End If
     End Sub
+    ''' <summary>
+    ''' PostgreSQL names the columns in lower case and Mono finds grid columns by name with case, so
+    ''' each generated column takes the upper-case name that the code uses.
+    ''' </summary>
+    Private Sub DataGridView1_ColumnAdded(ByVal sender As Object, ByVal e As DataGridViewColumnEventArgs) Handles DataGridView1.ColumnAdded
+        e.Column.Name = e.Column.Name.ToUpper
+    End Sub
     Private Sub LeeDirectorio()
 
-        Dim MyCommand As New OleDbCommand("DELETE FROM ESTUDIOS", conn)
+        Dim MyCommand As New OdbcCommand("DELETE FROM ESTUDIOS", conn)
 
         LlenaGrid()
 
     End Sub
     Private Sub RehacerBase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RehacerBase.Click
-        Dim MyCommand As New OleDbCommand("DELETE FROM ESTUDIOS", conn)
+        Dim MyCommand As New OdbcCommand("DELETE FROM ESTUDIOS", conn)
         MyCommand.ExecuteNonQuery()
 
         ListarDir(DirBase)
@@ -593,7 +600,7 @@ Public Class DBESTUDIOS
         Dim Borrado As Boolean
         Dim dirdel As String
         Dim Result As DialogResult
-        Dim MyCommand As New OleDbCommand("DELETE FROM ESTUDIOS", conn)
+        Dim MyCommand As New OdbcCommand("DELETE FROM ESTUDIOS", conn)
 
         ' AllowUserToAddRows is False in the designer, so RowCount - 1 is the last real row index.
         rows = DataGridView1.RowCount - 1
@@ -640,7 +647,7 @@ Public Class DBESTUDIOS
     ''' Same columns as LlenaGrid, ordered by FECHAEST with the newest first.
     ''' </summary>
     Private Sub OrdenarFechaEstudio()
-        Dim SGBD_OleDB As OleDbDataAdapter
+        Dim SGBD_OleDB As OdbcDataAdapter
         Dim DS As New DataSet
         Dim DT As New DataTable
         Dim sSQL As String
@@ -650,7 +657,7 @@ Public Class DBESTUDIOS
         sSQL = " SELECT NOMBRE,EDAD,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,OBRASOCIAL,TIPOESTUDIO,FECHAEST,ALMACEN,BORRAR FROM ESTUDIOS ORDER BY FECHAEST DESC"
 
 
-        SGBD_OleDB = New OleDbDataAdapter(sSQL, conn)
+        SGBD_OleDB = New OdbcDataAdapter(sSQL, conn)
         DS.Tables.Add("tabla")
         ' (3) EJECUTAMOS LA CONSULTA Y MOSTRAMOS LOS RESULTADOS...
         SGBD_OleDB.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
@@ -683,7 +690,7 @@ Public Class DBESTUDIOS
 
     End Sub
     Private Sub LlenaGridFiltrado()
-        Dim SGBD_OleDB As OleDbDataAdapter
+        Dim SGBD_OleDB As OdbcDataAdapter
         Dim DS As New DataSet
         Dim DT As New DataTable
         Dim sSQL As String
@@ -699,9 +706,9 @@ Public Class DBESTUDIOS
         sSQL = sSQL & "AND TIPOESTUDIO LIKE ? "
         sSQL = sSQL & "AND ALMACEN LIKE ? "
         sSQL = sSQL & "AND NUMEROACCESO LIKE ? "
-        ' OLE DB parameters bind by position, not by name. The AddWithValue calls below must stay
+        ' ODBC parameters bind by position, not by name. The AddWithValue calls below must stay
         ' in the same order as the ? marks in sSQL.
-        SGBD_OleDB = New OleDbDataAdapter(sSQL, conn)
+        SGBD_OleDB = New OdbcDataAdapter(sSQL, conn)
         ' Each filter is a prefix match: "GAR" becomes "GAR%" and matches "GARCIA". An empty box
         ' gives "%", which matches any non-NULL value. ListarDir never inserts NULL strings, so
         ' empty filters keep every row.
