@@ -686,7 +686,7 @@ Public Class DBESTUDIOS
         DataGridView1.Columns("FECHANAC").HeaderText = "FECHA DE NACIMIENTO"
         DataGridView1.Columns("FECHAEST").HeaderText = "FECHA DE ESTUDIO"
 
-        Totalfiltrados.Text = CStr(DataGridView1.Rows.Count - 1)
+        Totalfiltrados.Text = CStr(DataGridView1.Rows.Count)
 
     End Sub
     Private Sub LlenaGridFiltrado()
@@ -746,7 +746,7 @@ Public Class DBESTUDIOS
         DataGridView1.Columns("FECHANAC").HeaderText = "FECHA DE NACIMIENTO"
         DataGridView1.Columns("FECHAEST").HeaderText = "FECHA DE ESTUDIO"
 
-        Totalfiltrados.Text = CStr(DataGridView1.Rows.Count - 1)
+        Totalfiltrados.Text = CStr(DataGridView1.Rows.Count)
 
 
     End Sub
