@@ -9,8 +9,9 @@ Public Class ClaveDeServicioTecnico
     ''' Al hacer clic en el botón cancelar ocultamos la clave de servicio
     ''' </summary>
     Private Sub buttonCancelar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonCancelar.Click
-        ' Hide, not Close, keeps the instance alive for GetPassOk; pass_ok is left unchanged.
-        Me.Hide()
+        ' Closing a modal dialog keeps the instance for GetPassOk (Mono leaves the other windows
+        ' disabled when it is hidden); pass_ok is left unchanged.
+        Me.Close()
     End Sub
 
     ''' <summary>
@@ -28,7 +29,7 @@ Public Class ClaveDeServicioTecnico
         ' Exact, case-sensitive comparison.
         If (maskedTextBox1.Text.Equals("servicio")) Then
             pass_ok = True
-            Me.Hide()
+            Me.Close()
         Else
             MessageBox.Show("El password ingresado es incorrecto.", "Error de verificación.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
         End If

@@ -91,7 +91,7 @@ Public Class ConfiguracionWL
 
         ' Set even when a write failed, so GetFlagOk tells only that Aceptar was pressed.
         ok_flag = True
-        Me.Dispose()
+        Me.Close()
 
     End Sub
 
@@ -269,7 +269,7 @@ Public Class ConfiguracionWL
     ' Función que libera la ventana si no se desea hacer ninguna operación.
     Private Sub buttonCancelar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles buttonCancelar.Click
 
-        Me.Dispose()
+        Me.Close()
 
     End Sub
 
