@@ -263,7 +263,7 @@ Public Class DBESTUDIOS
         Dim encontrado As Boolean = False
 
         For Each fi In fileInf
-            Archivo = fi.ToString
+            Archivo = fi.Name
             ' The extension is taken from the last three characters and compared only against the
             ' spellings listed in the cases. "aVi" falls to Case Else.
             EXTENSIONARCHIVO = Strings.Right(Archivo, 3)
@@ -716,7 +716,8 @@ Public Class DBESTUDIOS
         SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@NOMBREMEDICO", Me.txtFiltroNombreMedico.Text & "%")
         SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@OBRASOCIAL", Me.txtFiltroObraSocial.Text & "%")
         SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@TIPOESTUDIO", Me.txtFiltroTipoEstudio.Text & "%")
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@ALMACEN", Me.txtFiltroAlmacenamiento.Text & "%")
+        ' PostgreSQL's LIKE takes the backslash as its escape character, so the path's own are doubled.
+        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@ALMACEN", Me.txtFiltroAlmacenamiento.Text.Replace("\", "\\") & "%")
         SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@NUMEROACCESO", Me.TextBoxFiltroAccessNumber.Text & "%")
         DS.Tables.Add("tabla")
         ' (3) EJECUTAMOS LA CONSULTA Y MOSTRAMOS LOS RESULTADOS...
