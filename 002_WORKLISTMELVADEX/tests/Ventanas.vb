@@ -25,6 +25,14 @@ Public Module Ventanas
         Return f.Text & ": " & CStr(campo.GetValue(f))
     End Function
 
+    ''' <summary>Runs SQL on the program's own connection and returns the first value.</summary>
+    Public Function Sql(ByVal texto As String) As Object
+        conectarse()
+        Using orden As New OdbcCommand(texto, conn)
+            Return orden.ExecuteScalar()
+        End Using
+    End Function
+
     Public Function Responder(ByVal resultado As DialogResult) As Action(Of Form)
         Return Sub(f) f.DialogResult = resultado
     End Function

@@ -28,13 +28,6 @@ Public Class WorklistTests
         Return ConVentanas(Sub() ventana.Show(), respuestas)
     End Function
 
-    Private Shared Function Sql(ByVal texto As String) As Object
-        conectarse()
-        Using orden As New OdbcCommand(texto, conn)
-            Return orden.ExecuteScalar()
-        End Using
-    End Function
-
     Private Shared Sub Insertar(ByVal nombre As String, ByVal nacimiento As String, ByVal medico As String, ByVal tipo As String)
         Sql("INSERT INTO WORKLIST VALUES('" & nombre & "','ID" & nombre.Length & "','77','" & nacimiento & "','" & medico & "','" & tipo & "')")
     End Sub

@@ -33,13 +33,6 @@ Public Class EstudiosTests
         Return ConVentanas(Sub() ventana.Show(), respuestas)
     End Function
 
-    Private Shared Function Sql(ByVal texto As String) As Object
-        conectarse()
-        Using orden As New OdbcCommand(texto, conn)
-            Return orden.ExecuteScalar()
-        End Using
-    End Function
-
     Private ReadOnly Property Grilla As DataGridView
         Get
             Return Ctl(Of DataGridView)(ventana, "DataGridView1")
