@@ -186,9 +186,9 @@ Partial Public Class WORKLISTCPTC
                 Fecha = Fecha.ToString
                 treso = Fecha.ToString
                 ' DateOfBirth.ToString carries a time after the first space; LSet keeps only the
-                ' characters before it.
+                ' characters before it. A blank date has no space and is kept as it is.
                 indice = treso.IndexOf(" ")
-                Fecha = LSet(Fecha, indice) 'quitar horario
+                If indice >= 0 Then Fecha = LSet(Fecha, indice) 'quitar horario
 
                 ' A blank birth date is stored as a fixed placeholder so FECHANAC always holds
                 ' d/m/y text that the row click handlers can split.
@@ -248,17 +248,17 @@ Partial Public Class WORKLISTCPTC
 
                     ' The prefix length for all three comparisons comes from filter 1. With filter
                     ' 1 "RX", the first 2 characters of the description are compared with "RX" and
-                    ' with the first 2 characters of filters 2 and 3. An empty filter 1 gives
-                    ' length 0, so every inserted row is counted.
-                    DiferenciaFiltro = NombreNumDoc.Substring(0, Len(TextBoxFiltroTipoEstudio.Text))
+                    ' with the first 2 characters of filters 2 and 3; a shorter text is taken whole.
+                    ' An empty filter 1 gives length 0, so every inserted row is counted.
+                    DiferenciaFiltro = Strings.Left(NombreNumDoc, Len(TextBoxFiltroTipoEstudio.Text))
                     TextoFiltro = TextBoxFiltroTipoEstudio.Text
 
                     treso = TextBoxFiltroTipoEstudio2.Text
                     tres = TextBoxFiltroTipoEstudio3.Text
 
 
-                    treso = treso.Substring(0, Len(TextBoxFiltroTipoEstudio.Text))
-                    tres = tres.Substring(0, Len(TextBoxFiltroTipoEstudio.Text))
+                    treso = Strings.Left(treso, Len(TextBoxFiltroTipoEstudio.Text))
+                    tres = Strings.Left(tres, Len(TextBoxFiltroTipoEstudio.Text))
 
 
                     If DiferenciaFiltro = TextoFiltro Or DiferenciaFiltro = treso Or DiferenciaFiltro = tres Then

@@ -121,6 +121,18 @@ Public Class WorklistTests
     End Sub
 
     <Fact>
+    Public Sub Consulta_FiltroODescripcionMasCortosYNacimientoEnBlanco_GuardaTodasLasFilas()
+        Archivos(False, "||RX|E|", "AP")
+        Abrir()
+        Using New Servidor(Entradas(0), Entradas(1), Servidor.Entrada("LUNA^ANA", "1006", "5006", "", "RUIZ^PABLO", "R", "AP"))
+            Assert.Empty(Clic("Button2"))
+        End Using
+        Assert.Equal({"GARCIA^MARIA", "LUNA^ANA", "PEREZ^JUAN"}, Celdas("NOMBRE").OrderBy(Function(n) n))
+        Assert.Equal("1", Texto("CantPacientes"))
+        Assert.Equal(New Date(1800, 1, 1), CDate(Sql("SELECT FECHANAC FROM WORKLIST WHERE IDPACIENTE = '1006'")))
+    End Sub
+
+    <Fact>
     Public Sub Consulta_ServidorCaido_PreguntaSiSigueYNoTerminaElPrograma()
         Archivos(False, SinFiltros, "AP", Servidor.Puerto + 1)
         Abrir()

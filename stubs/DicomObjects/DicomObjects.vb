@@ -67,12 +67,13 @@ Public Class DicomDataSet
         End Set
     End Property
 
-    ''' <summary>The patient's birth date (0010,0030); Nothing when it is empty or not a date.</summary>
-    Public ReadOnly Property DateOfBirth() As Date
+    ''' <summary>The patient's birth date (0010,0030) as a Date; its text when it is empty or not a date.</summary>
+    Public ReadOnly Property DateOfBirth() As Object
         Get
             Dim fecha As Date
-            Date.TryParseExact(Attributes(&H10, &H30).Value.ToString, "yyyyMMdd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, fecha)
-            Return fecha
+            Dim texto As String = Attributes(&H10, &H30).Value.ToString
+            If Date.TryParseExact(texto, "yyyyMMdd", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, fecha) Then Return fecha
+            Return texto
         End Get
     End Property
 End Class
