@@ -26,8 +26,8 @@ Public Class ClaveDeServicioTecnico
     ''' correctamente y vemos si proseguimos o no.
     ''' </summary>
     Private Sub buttonAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles buttonAceptar.Click
-        ' Exact, case-sensitive comparison.
-        If (maskedTextBox1.Text.Equals("servicio")) Then
+        ' Exact, case-sensitive comparison with the service password of the program's settings.
+        If (maskedTextBox1.Text.Equals(My.Settings.ClaveServicio)) Then
             pass_ok = True
             Me.Close()
         Else

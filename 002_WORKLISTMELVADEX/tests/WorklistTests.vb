@@ -238,6 +238,12 @@ Public Class WorklistTests
         Assert.True(ventana.IsDisposed)
     End Sub
 
+    ''' <summary>Sets the service password of the program's settings: the test runner's .config has none.</summary>
+    Private Shared Sub ClaveDeServicio(ByVal clave As String)
+        Dim ajustes As Global.System.Configuration.SettingsBase = GetType(WORKLISTCPTC).Assembly.GetType("WORKLIST_MELVADEX.My.MySettings").GetProperty("Default").GetValue(Nothing)
+        ajustes("ClaveServicio") = clave
+    End Sub
+
     ''' <summary>Answers the service password dialog with the given password.</summary>
     Private Shared Function Clave(ByVal texto As String, ByVal boton As String) As Action(Of Form)
         Return Sub(f)
@@ -249,25 +255,27 @@ Public Class WorklistTests
     <Fact>
     Public Sub Configuracion_ClaveIncorrectaSeRechazaYCancelarNoEscribeNada()
         Archivos(False, SinFiltros, "AP")
+        ClaveDeServicio("clave-local")
         Abrir()
         Dim antes As String = File.ReadAllText(Path.Combine(Carpeta, "Config.dat"))
         Dim equivocada As Action(Of Form) = Sub(f)
-                                                Clave("Servicio", "buttonAceptar")(f)
+                                                Clave("Clave-local", "buttonAceptar")(f)
                                                 Ctl(Of Button)(f, "buttonCancelar").PerformClick()
                                             End Sub
         Assert.Equal({"Ingreso de password (Acceso solo para personal técnico calificado)", "Error de verificación.: El password ingresado es incorrecto."},
                      Clic("ButtonConfig", equivocada, Responder(DialogResult.OK)))
-        Dim vistas As List(Of String) = Clic("ButtonConfig", Clave("servicio", "buttonAceptar"), Sub(f)
+        Dim vistas As List(Of String) = Clic("ButtonConfig", Clave("clave-local", "buttonAceptar"), Sub(f)
                                                                                                      Ctl(Of TextBox)(f, "textBoxIPServer").Text = "10.0.0.9"
                                                                                                      Ctl(Of Button)(f, "buttonCancelar").PerformClick()
                                                                                                  End Sub)
-        Assert.Equal(2, vistas.Count)
+        Assert.Equal("Configuración WorkList", vistas(1))
         Assert.Equal(antes, File.ReadAllText(Path.Combine(Carpeta, "Config.dat")))
     End Sub
 
     <Fact>
     Public Sub Configuracion_VerificaIPYPuertoYGuardaConfigYModalidad()
         Archivos(False, "PER|GOM|RX|EC|TC", "AP")
+        ClaveDeServicio("servicio")
         Abrir()
         Dim leidos As New List(Of String)
         Dim configurar As Action(Of Form) =

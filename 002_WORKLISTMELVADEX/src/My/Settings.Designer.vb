@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        ''' <summary>Service password of the configuration dialog; its value is in the program's .exe.config.</summary>
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+        Public ReadOnly Property ClaveServicio() As String
+            Get
+                Return CType(Me("ClaveServicio"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
