@@ -36,7 +36,7 @@ Public Class ConfiguracionWL
                     v_ip = ip
                 End If
                 num_ip(i) = Integer.Parse(v_ip)
-                If num_ip(i) > 255 Then
+                If num_ip(i) > 255 Or num_ip(i) < 0 Then
                     num_ip(0) = 0
                     num_ip(1) = 0
                     num_ip(2) = 0

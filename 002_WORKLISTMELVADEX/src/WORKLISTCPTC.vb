@@ -37,11 +37,12 @@ Partial Public Class WORKLISTCPTC
         LeerFiltroInicial()
         LeerConfiguracion()
         ' Only a fifth Config.dat line equal to "1" queries the server on start; otherwise the
-        ' form opens straight in manual entry.
+        ' form opens straight in manual entry. PerformClick would do nothing here, since the form is
+        ' not visible yet.
         If conexion_inicial = True Then
             LeerWorklist()
         Else
-            IngresoManual.PerformClick()
+            IngresoManual_Click(IngresoManual, EventArgs.Empty)
         End If
 
     End Sub
