@@ -179,6 +179,9 @@ Public Class DBESTUDIOS
         Dim sName As String
         Dim iCont As Integer
 
+        ' No base folder (DirRemotoSelec.dat missing or empty): there is nothing to scan.
+        If sDir = "" Then Exit Sub
+
         ' Llama a la función incorporada Dir para obtener
         ' el primer subdirectorio.
         sName = Dir(sDir, FileAttribute.Directory)
@@ -293,7 +296,7 @@ Public Class DBESTUDIOS
     End Function
 
     ''' <summary>
-    ''' Returns True whenever the file exists, after attempting to load its fields.
+    ''' Returns True when the file exists and its fields were read.
     ''' </summary>
     Private Function VerificaPacienteDat(ByVal Directorio As String) As Boolean
 
@@ -319,6 +322,8 @@ Public Class DBESTUDIOS
 
         'EL ARCHIVO DATOS DE LA IMAGEN SIEMPRE TIENE EL MISMO NOMBRE QUE EL ARCHIVO DE LA IMAGEN SOLO QUE SU EXTENSION CAMBIA. ES .DAT
         FileOpen(1, FileData, OpenMode.Input)
+        ' A .dat file shorter than expected makes LineInput throw; Finally closes it all the same.
+        Try
         For i = 0 To 9
             Texto = LineInput(1)
         Next
@@ -392,7 +397,9 @@ Public Class DBESTUDIOS
             FechaEstudio = Strings.Left(CStr(FileDateTime(FileData)), 10)
         End If
 
-        FileClose(1)
+        Finally
+            FileClose(1)
+        End Try
 
     End Sub
     '****************************************************************
@@ -405,6 +412,7 @@ Public Class DBESTUDIOS
 
         'EL ARCHIVO DATOS DE LA IMAGEN SIEMPRE TIENE EL MISMO NOMBRE QUE EL ARCHIVO DE LA IMAGEN SOLO QUE SU EXTENSION CAMBIA. ES .DAT
         FileOpen(1, FileData, OpenMode.Input)
+        Try
 
         Texto = LineInput(1)
         If Texto = "" Then
@@ -474,7 +482,9 @@ Public Class DBESTUDIOS
             FechaEstudio = Strings.Left(CStr(FileDateTime(FileData)), 10)
         End If
 
-        FileClose(1)
+        Finally
+            FileClose(1)
+        End Try
 
     End Sub
 
@@ -520,6 +530,8 @@ Public Class DBESTUDIOS
         'Obtenemos el Row a partir del contexto (sender)
         Dim row As DataGridViewRow
         row = Me.DataGridView1.CurrentRow
+        ' With no row (an empty or filtered-out grid) there is no study to choose.
+        If row Is Nothing Then Exit Sub
         Me.PacienteSeleccionado.Text = Convert.ToString(row.Cells(0).Value)
         ' Cells(9) is ALMACEN in the SELECT order.
         PathElegido = Convert.ToString(row.Cells(9).Value)
@@ -566,8 +578,8 @@ Public Class DBESTUDIOS
 
     Private Sub LeeDatosPaciente(ByRef FileData As String)
         Try
-            ' The reading order below is the line order of paciente.dat. Any read error is
-            ' swallowed, leaving the fields as they were.
+            ' The reading order below is the line order of paciente.dat. A read error goes on to
+            ' VerificaPacienteDat, so the fields of an earlier folder are not stored for this one.
             Dim myReader As New System.IO.StreamReader(FileData, System.Text.Encoding.UTF8)
             NombrePaciente = myReader.ReadLine()
             IdPaciente = myReader.ReadLine()
@@ -581,6 +593,7 @@ Public Class DBESTUDIOS
             myReader.Close()
 
         Catch exc As System.Exception
+            Throw
         End Try
     End Sub
     Private Sub Marcar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
@@ -832,7 +845,7 @@ Public Class DBESTUDIOS
             DirBase = myReader.ReadLine()
             myReader.Close()
         Catch exc As System.Exception
-
+            MsgBox("No se encuentra el archivo \DirRemotoSelec.dat", MsgBoxStyle.Exclamation, "BASE DE PACIENTES")
         End Try
 
     End Sub

@@ -73,6 +73,17 @@ Public Class EstudiosTests
     End Sub
 
     <Fact>
+    Public Sub Inicio_PacienteDatQueNoSePuedeLeer_NoSeGuardaConLosDatosDeOtraCarpeta()
+        Estudio("ROJAS ELSA|45678|1004|10/10/1950|RX TORAX|RUIZ PABLO|PAMI|76|01/12/2026")
+        Using New FileStream(Path.Combine("ESTUDIOS", "ROJAS ELSA - 1004", "paciente.dat"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Assert.Empty(Abrir())
+        End Using
+
+        Assert.Equal({"GOMEZ ANA", "PEREZ JUAN", "O NEIL ROSA"}, Nombres())
+        Assert.Equal(0L, CLng(Sql("SELECT COUNT(*) FROM ESTUDIOS WHERE ALMACEN LIKE '%ROJAS%'")))
+    End Sub
+
+    <Fact>
     Public Sub Inicio_FechaQueLaBaseRechaza_SeDescartaYSeCuentaEnElMensaje()
         Estudio("ROJAS ELSA|45678|1004|31/02/2000|RX TORAX|RUIZ PABLO|PAMI|26|01/12/2026")
 
@@ -118,6 +129,11 @@ Public Class EstudiosTests
     <Fact>
     Public Sub Elegir_ClicMuestraElPaciente_AceptarEscribeLaCarpetaSinRaizYCierra()
         Abrir()
+        Ctl(Of TextBox)(ventana, "txtFiltroNombre").Text = "ZZZ"
+        Assert.Empty(Clic("Aceptar"))
+        Assert.False(File.Exists(Salida))
+        Ctl(Of TextBox)(ventana, "txtFiltroNombre").Text = ""
+
         Grilla.CurrentCell = Grilla.Rows(1).Cells(0)
         Evento(Grilla, "CellClick", New DataGridViewCellEventArgs(0, 1))
         Assert.Equal("PEREZ JUAN", Texto("PacienteSeleccionado"))
