@@ -94,8 +94,8 @@ namespace XICaptureExample
             if (capture == IntPtr.Zero)
                 return 1;
 
-            // Properties (XIP_OpenPropertyHandle returns an int, too small for a 64-bit handle, so the
-            // handle comes from XIS_OpenVideoCapturePropertyHandle)
+            // Properties (through the capture handle; XIP_OpenPropertyHandle takes a DirectShow
+            // capture filter instead)
             IntPtr property = LibXIStream.XIS_OpenVideoCapturePropertyHandle(capture);
             var inputType = LibXIProperty.XIPHD_INPUT_TYPE.XIPHD_INPUT_DVI_HDMI;
             int result = LibXIProperty.XIPHD_GetInputType(property, ref inputType);

@@ -35,7 +35,7 @@ namespace XICaptureCSharp
         /// calling convention, and a mismatch corrupts the stack on return.
         /// </summary>
         [DllImport("LibXIProperty.dll", CallingConvention = CallingConvention.Cdecl)]
-        public static extern int XIP_OpenPropertyHandle(IntPtr pCaptureFilter);
+        public static extern IntPtr XIP_OpenPropertyHandle(IntPtr pCaptureFilter);
         [DllImport("LibXIProperty.dll", CallingConvention = CallingConvention.Cdecl)]
         public static extern void XIP_ClosePropertyHandle(IntPtr hXIProperty);
         [DllImport("LibXIProperty.dll", CallingConvention = CallingConvention.Cdecl)]
