@@ -125,6 +125,8 @@ Public Class DBESTUDIOS
         DataGridView1.Columns("FECHANAC").HeaderText = "FECHA DE NACIMIENTO"
         DataGridView1.Columns("FECHAEST").HeaderText = "FECHA DE ESTUDIO"
 
+        Totalfiltrados.Text = CStr(DataGridView1.Rows.Count)
+
     End Sub
     Private Sub dataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellClick
         ' Verifica si se ha cliqueado sobre una fila

@@ -158,6 +158,7 @@ Public Class EstudiosTests
         Assert.False(Directory.Exists(Path.Combine("ESTUDIOS", "GOMEZ ANA - 1002")))
         Assert.Equal({"O NEIL ROSA", "PEREZ JUAN"}, Nombres().OrderBy(Function(n) n))
         Assert.Equal(2L, CLng(Sql("SELECT COUNT(*) FROM ESTUDIOS")))
+        Assert.Equal("2", Texto("Totalfiltrados"))
     End Sub
 
     <Fact>
@@ -181,6 +182,7 @@ Public Class EstudiosTests
 
         Assert.Contains("DIAZ LUIS", Nombres())
         Assert.Equal(4, Nombres().Length)
+        Assert.Equal("4", Texto("Totalfiltrados"))
     End Sub
 
     ''' <summary>An image's .dat: the series type at line serie; the name at line nombre, then the clinic,
