@@ -3,7 +3,6 @@ Imports System.Windows.Forms
 Imports System.Data
 Imports System.Data.Odbc
 Imports System.Data.DataTable
-Imports System.Data.OleDb
 Imports System.ComponentModel
 
 
@@ -16,7 +15,7 @@ Partial Public Class WORKLISTCPTC
     Public xAETitle_WL
     Public xIP_WL
     Dim conexion_inicial As Boolean
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub WORKLISTCPTC_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Removes the output file of an earlier run; the error when it does not exist is ignored.
         Try
@@ -79,13 +78,13 @@ Partial Public Class WORKLISTCPTC
         cmd.CommandType = CommandType.Text
         cmd.Connection = conn
 
-        Dim Ver As Object
+        Dim IdPaciente As Object
         Dim i As Integer
 
         Dim ModalidadItem As Object
         Dim Fecha As Object
         Dim NombreMedico As Object
-        Dim NombreNumDoc As Object
+        Dim DescripcionEstudio As Object
 
 
         Dim numero_pacientes_descartados As Integer = 0
@@ -97,21 +96,20 @@ Partial Public Class WORKLISTCPTC
         Dim DS_QUERY_SPQ As New DicomObjects.DicomDataSet
         Dim DS_QUERY_SPQ_mac As New DicomObjects.DicomDataSets
         Dim DS_RESP_SPQ_mac As DicomObjects.DicomDataSets
-        Dim DS_QUERY_SPQ_Item As DicomObjects.DicomDataSet
+        Dim DS_RESP_SPQ_Item As DicomObjects.DicomDataSet
 
 
         Dim fechadicomdesde As String
         Dim fechadicomhasta As String
 
-        Dim treso As String
-        Dim tres As String
+        Dim TextoFiltro2 As String
+        Dim TextoFiltro3 As String
         Dim DiferenciaFiltro As String
         Dim TextoFiltro As String
         Dim indice As Integer
         Dim write As System.IO.StreamWriter
         Dim NombrePaciente As Object
         Dim Acceso As Object
-        Dim TipoEstudio As Object
         Dim contador_pacientes As Integer
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -175,20 +173,16 @@ Partial Public Class WORKLISTCPTC
 
                 ' Only the first scheduled step in the sequence is read; any further steps of the
                 ' same request are ignored.
-                DS_QUERY_SPQ_Item = DS_RESP_SPQ_mac.Item(1) 'este remplaza a DS_PARAM_SPS
+                DS_RESP_SPQ_Item = DS_RESP_SPQ_mac.Item(1) 'este remplaza a DS_PARAM_SPS
 
-
-                DS_QUERY_SPQ_Item = DS_RESP_SPQ_mac.Item(1) 'este remplaza a DS_PARAM_SPS
                 'Obtiene los valores de las variables de los atributos de la respuesta
-                NombrePaciente = rsitem.Attributes(16, 16).Value
-                ver = rsitem.PatientID
+                NombrePaciente = rsitem.Attributes(&H10, &H10).Value
+                IdPaciente = rsitem.PatientID
                 Acceso = rsitem.Attributes(&H8, &H50)._Value
-                Fecha = rsitem.DateOfBirth
-                Fecha = Fecha.ToString
-                treso = Fecha.ToString
+                Fecha = rsitem.DateOfBirth.ToString
                 ' DateOfBirth.ToString carries a time after the first space; LSet keeps only the
                 ' characters before it. A blank date has no space and is kept as it is.
-                indice = treso.IndexOf(" ")
+                indice = Fecha.IndexOf(" ")
                 If indice >= 0 Then Fecha = LSet(Fecha, indice) 'quitar horario
 
                 ' A blank birth date is stored as a fixed placeholder so FECHANAC always holds
@@ -196,13 +190,12 @@ Partial Public Class WORKLISTCPTC
                 If Trim(Fecha) = "" Then
                     Fecha = "01/01/1800"
                 End If
-                ModalidadItem = DS_QUERY_SPQ_Item.Attributes(&H8, &H60)._Value
-                NombreMedico = rsitem.Attributes(8, 144)._Value
-                TipoEstudio = rsitem.Attributes(&H8, &H20)._Value
+                ModalidadItem = DS_RESP_SPQ_Item.Attributes(&H8, &H60)._Value
+                NombreMedico = rsitem.Attributes(&H8, &H90)._Value
 
                 ' The Requested Procedure Description fills TIPOESTUDIO, which the study type
                 ' filters match against.
-                NombreNumDoc = rsitem.Attributes(&H32, &H1060).Value
+                DescripcionEstudio = rsitem.Attributes(&H32, &H1060).Value
 
 
                 ' "TT" lets every modality through; otherwise only steps whose modality equals the
@@ -212,7 +205,7 @@ Partial Public Class WORKLISTCPTC
 
                     NombrePaciente = QuitarApostrofe(NombrePaciente.ToString) 'reemplaza el ' por un espacio
                     NombreMedico = QuitarApostrofe(NombreMedico.ToString)
-                    NombreNumDoc = QuitarApostrofe(NombreNumDoc.ToString)
+                    DescripcionEstudio = QuitarApostrofe(DescripcionEstudio.ToString)
 
                     Dim consulta As String
                     consulta = "INSERT INTO WORKLIST(NOMBRE,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,TIPOESTUDIO)"
@@ -220,11 +213,11 @@ Partial Public Class WORKLISTCPTC
 
                     write.WriteLine("------------ Nuevo Paciente -------------")
                     write.WriteLine("Nombre Paciente: " & NombrePaciente)
-                    write.WriteLine("ID Paciente: " & ver)
+                    write.WriteLine("ID Paciente: " & IdPaciente)
                     write.WriteLine("Acc Paciente: " & Acceso)
                     write.WriteLine("Fecha Nac: " & Fecha)
                     write.WriteLine("Medico: " & NombreMedico)
-                    write.WriteLine("Tipo de Estudio: " & NombreNumDoc)
+                    write.WriteLine("Tipo de Estudio: " & DescripcionEstudio)
 
                     ' ODBC binds "?" markers by position, not by name, so the AddWithValue calls
                     ' must stay in the column order of the INSERT; the "@" names are ignored.
@@ -232,11 +225,11 @@ Partial Public Class WORKLISTCPTC
                     cmd.CommandText = consulta
                     cmd.Parameters.Clear()
                     cmd.Parameters.AddWithValue("@NOMBRE", "" & NombrePaciente)
-                    cmd.Parameters.AddWithValue("@IDPACIENTE", "" & ver)
+                    cmd.Parameters.AddWithValue("@IDPACIENTE", "" & IdPaciente)
                     cmd.Parameters.AddWithValue("@NUMEROACCESO", "" & Acceso)
                     cmd.Parameters.AddWithValue("@FECHANAC", "" & Fecha)
                     cmd.Parameters.AddWithValue("@NOMBREMEDICO", "" & NombreMedico)
-                    cmd.Parameters.AddWithValue("@TIPOESTUDIO", "" & NombreNumDoc)
+                    cmd.Parameters.AddWithValue("@TIPOESTUDIO", "" & DescripcionEstudio)
                     ' A failed insert is logged and counted as discarded; the loop goes on with
                     ' the next response.
                     Try
@@ -251,18 +244,18 @@ Partial Public Class WORKLISTCPTC
                     ' 1 "RX", the first 2 characters of the description are compared with "RX" and
                     ' with the first 2 characters of filters 2 and 3; a shorter text is taken whole.
                     ' An empty filter 1 gives length 0, so every inserted row is counted.
-                    DiferenciaFiltro = Strings.Left(NombreNumDoc, Len(TextBoxFiltroTipoEstudio.Text))
+                    DiferenciaFiltro = Strings.Left(DescripcionEstudio, Len(TextBoxFiltroTipoEstudio.Text))
                     TextoFiltro = TextBoxFiltroTipoEstudio.Text
 
-                    treso = TextBoxFiltroTipoEstudio2.Text
-                    tres = TextBoxFiltroTipoEstudio3.Text
+                    TextoFiltro2 = TextBoxFiltroTipoEstudio2.Text
+                    TextoFiltro3 = TextBoxFiltroTipoEstudio3.Text
 
 
-                    treso = Strings.Left(treso, Len(TextBoxFiltroTipoEstudio.Text))
-                    tres = Strings.Left(tres, Len(TextBoxFiltroTipoEstudio.Text))
+                    TextoFiltro2 = Strings.Left(TextoFiltro2, Len(TextBoxFiltroTipoEstudio.Text))
+                    TextoFiltro3 = Strings.Left(TextoFiltro3, Len(TextBoxFiltroTipoEstudio.Text))
 
 
-                    If DiferenciaFiltro = TextoFiltro Or DiferenciaFiltro = treso Or DiferenciaFiltro = tres Then
+                    If DiferenciaFiltro = TextoFiltro Or DiferenciaFiltro = TextoFiltro2 Or DiferenciaFiltro = TextoFiltro3 Then
                         contador_pacientes = contador_pacientes + 1
 
                     End If
@@ -306,7 +299,7 @@ Partial Public Class WORKLISTCPTC
         LlenaGridFiltrado()
     End Sub
 
-    Private Sub dataGridView1_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles Worklist.RowHeaderMouseClick
+    Private Sub Worklist_RowHeaderMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles Worklist.RowHeaderMouseClick
         Dim i As Integer
         Dim Fecha As String
 
@@ -315,22 +308,21 @@ Partial Public Class WORKLISTCPTC
         Worklist.Rows(e.RowIndex).Selected = True
 
         If (e.RowIndex >= 0) Then
-            Dim row As DataGridViewRow = Me.Worklist.Rows(e.RowIndex)
-            Dim roww As DataGridViewRow = Me.Worklist.CurrentRow
+            Dim row As DataGridViewRow = Me.Worklist.CurrentRow
             ' Cell indexes 0 to 5 follow the column order of the SELECT in LlenaGrid and
             ' LlenaGridFiltrado.
-            PacienteSeleccionado.Text = Convert.ToString(roww.Cells(0).Value)
-            LabelNombre.Text = Convert.ToString(roww.Cells(0).Value)
-            LabelID.Text = Convert.ToString(roww.Cells(1).Value)
-            LabelAcceso.Text = Convert.ToString(roww.Cells(2).Value)
-            Fecha = Convert.ToString(roww.Cells(3).Value)
+            PacienteSeleccionado.Text = Convert.ToString(row.Cells(0).Value)
+            LabelNombre.Text = Convert.ToString(row.Cells(0).Value)
+            LabelID.Text = Convert.ToString(row.Cells(1).Value)
+            LabelAcceso.Text = Convert.ToString(row.Cells(2).Value)
+            Fecha = Convert.ToString(row.Cells(3).Value)
             i = Fecha.IndexOf(" ")
             Fecha = LSet(Fecha, i)
             LabelFechaNacDia.Text = ObtenerFechaDia(Fecha)
             LabelFechaNacMes.Text = ObtenerFechaMes(Fecha)
             LabelFechaNacAnio.Text = ObtenerFechaAnio(Fecha)
-            LabelMedico.Text = Convert.ToString(roww.Cells(4).Value)
-            LabelTipoEstudio.Text = Convert.ToString(roww.Cells(5).Value)
+            LabelMedico.Text = Convert.ToString(row.Cells(4).Value)
+            LabelTipoEstudio.Text = Convert.ToString(row.Cells(5).Value)
             Aceptar.Enabled = True
 
             DeshabilitaEdicion()
@@ -451,7 +443,7 @@ Partial Public Class WORKLISTCPTC
 
     End Sub
 
-    Private Sub dataGridView1_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Worklist.CellClick
+    Private Sub Worklist_CellClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Worklist.CellClick
 
 
         Dim i As Integer
@@ -460,11 +452,10 @@ Partial Public Class WORKLISTCPTC
         Worklist.SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
 
         If (e.RowIndex >= 0) Then
-            Dim row As DataGridViewRow = Me.Worklist.Rows(e.RowIndex)
-            Dim roww As DataGridViewRow = Me.Worklist.CurrentRow
+            Dim row As DataGridViewRow = Me.Worklist.CurrentRow
             Worklist.Rows(e.RowIndex).Selected = True
 
-            Fecha = Convert.ToString(roww.Cells(3).Value)
+            Fecha = Convert.ToString(row.Cells(3).Value)
             i = Fecha.IndexOf(" ")
             Fecha = LSet(Fecha, i)
             ' If the birth date cannot be split the handler exits before touching any field, so
@@ -477,12 +468,12 @@ Partial Public Class WORKLISTCPTC
                 Exit Sub
 
             End Try
-            PacienteSeleccionado.Text = Convert.ToString(roww.Cells(0).Value)
-            LabelNombre.Text = Convert.ToString(roww.Cells(0).Value)
-            LabelID.Text = Convert.ToString(roww.Cells(1).Value)
-            LabelAcceso.Text = Convert.ToString(roww.Cells(2).Value)
-            LabelMedico.Text = Convert.ToString(roww.Cells(4).Value)
-            LabelTipoEstudio.Text = Convert.ToString(roww.Cells(5).Value)
+            PacienteSeleccionado.Text = Convert.ToString(row.Cells(0).Value)
+            LabelNombre.Text = Convert.ToString(row.Cells(0).Value)
+            LabelID.Text = Convert.ToString(row.Cells(1).Value)
+            LabelAcceso.Text = Convert.ToString(row.Cells(2).Value)
+            LabelMedico.Text = Convert.ToString(row.Cells(4).Value)
+            LabelTipoEstudio.Text = Convert.ToString(row.Cells(5).Value)
             Aceptar.Enabled = True
 
             DeshabilitaEdicion()
@@ -566,7 +557,7 @@ Partial Public Class WORKLISTCPTC
                 Application.Exit()
 
             End If
-            ' Application.Exit returns to its caller, so Form1_Load goes on after this method.
+            ' Application.Exit returns to its caller, so WORKLISTCPTC_Load goes on after this method.
             Application.Exit()
         End Try
 
@@ -602,7 +593,6 @@ Partial Public Class WORKLISTCPTC
         Dim ds As DataSet
         Dim da As OdbcDataAdapter
         ds = New DataSet
-        Dim dt As New DataTable
 
 
         Dim str As String = " SELECT NOMBRE,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,TIPOESTUDIO FROM WORKLIST"
@@ -651,7 +641,6 @@ Partial Public Class WORKLISTCPTC
         Dim ds As DataSet
         Dim da As OdbcDataAdapter
         ds = New DataSet
-        Dim dt As New DataTable
 
 
         Dim str As String = " SELECT NOMBRE,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,TIPOESTUDIO FROM WORKLIST WHERE "
@@ -872,7 +861,7 @@ Partial Public Class WORKLISTCPTC
     End Function
 
     ''' <summary>
-    ''' Settings are read only in Form1_Load, hence the restart message below.
+    ''' Settings are read only in WORKLISTCPTC_Load, hence the restart message below.
     ''' </summary>
     Private Sub ButtonConfig_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonConfig.Click
         Dim cs As New ClaveDeServicioTecnico
