@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 Imports System.IO
 ''' <summary>
 ''' Scans DirBase for study folders holding paciente.dat, loads them into ESTUDIOS, shows them for
@@ -59,9 +58,8 @@ Public Class DBESTUDIOS
 
 
     Private Sub LlenaGrid()
-        Dim SGBD_OleDB As OdbcDataAdapter
+        Dim SGBD_Odbc As OdbcDataAdapter
         Dim DS As New DataSet
-        Dim DT As New DataTable
         Dim sSQL As String
 
         '    (1) INGRESAMOS LA CONSULTA...
@@ -69,10 +67,10 @@ Public Class DBESTUDIOS
         sSQL = " SELECT NOMBRE,EDAD,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,OBRASOCIAL,TIPOESTUDIO,FECHAEST,ALMACEN,BORRAR FROM ESTUDIOS"
 
 
-        SGBD_OleDB = New OdbcDataAdapter(sSQL, conn)
+        SGBD_Odbc = New OdbcDataAdapter(sSQL, conn)
         DS.Tables.Add("tabla")
         ' (3) EJECUTAMOS LA CONSULTA Y MOSTRAMOS LOS RESULTADOS...
-        SGBD_OleDB.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
+        SGBD_Odbc.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
         ' Grid columns are generated from the bound DataTable, so the width, ReadOnly and header
         ' settings below only work after this assignment. Their names must match the SELECT list.
         DataGridView1.DataSource = DS.Tables("tabla") 'Bind de la tabla con el Origen de Datos
@@ -137,7 +135,6 @@ Public Class DBESTUDIOS
         'Obtenemos el Row a partir del contexto (sender)
         If e.RowIndex >= 0 Then
             Dim row As DataGridViewRow
-            row = Me.DataGridView1.Rows(e.RowIndex)
 
             ' Seleccionamos sólo la fila que se ha cliqueado 
             row = Me.DataGridView1.CurrentRow
@@ -408,7 +405,6 @@ Public Class DBESTUDIOS
     Private Sub LeeDatosBMP(ByRef FileData As String)
         Dim Numero As Short
         Dim Texto As String
-        Dim aux As String
         Dim i As Short
 
 
@@ -471,8 +467,6 @@ Public Class DBESTUDIOS
             Texto = " "
         End If
 
-        aux = Strings.Right(FileData, Len(FileData) - InStr(1, FileData, "_"))
-        aux = Strings.Right(aux, Len(aux) - InStr(1, aux, "_"))
         Texto = LineInput(1)
         If Texto = "" Then
             Texto = " "
@@ -491,11 +485,10 @@ Public Class DBESTUDIOS
     End Sub
 
 
-    Private Sub dataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
+    Private Sub dataGridView1_CellContentClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
         'Obtenemos el Row a partir del contexto (sender)
         If e.RowIndex >= 0 Then
             Dim row As DataGridViewRow
-            row = Me.DataGridView1.Rows(e.RowIndex)
 
             ' Seleccionamos sólo la fila que se ha cliqueado 
             row = Me.DataGridView1.CurrentRow
@@ -579,24 +572,19 @@ Public Class DBESTUDIOS
     End Sub
 
     Private Sub LeeDatosPaciente(ByRef FileData As String)
-        Try
-            ' The reading order below is the line order of paciente.dat. A read error goes on to
-            ' VerificaPacienteDat, so the fields of an earlier folder are not stored for this one.
-            Dim myReader As New System.IO.StreamReader(FileData, System.Text.Encoding.UTF8)
-            NombrePaciente = myReader.ReadLine()
-            IdPaciente = myReader.ReadLine()
-            NumeroDeAcceso = myReader.ReadLine()
-            FechaNacimiento = myReader.ReadLine()
-            TipoDeEstudio = myReader.ReadLine()
-            NombreDelMedico = myReader.ReadLine()
-            ObraSocial = myReader.ReadLine()
-            EdadDelPaciente = myReader.ReadLine()
-            FechaEstudio = myReader.ReadLine()
-            myReader.Close()
-
-        Catch exc As System.Exception
-            Throw
-        End Try
+        ' The reading order below is the line order of paciente.dat. A read error goes on to
+        ' VerificaPacienteDat, so the fields of an earlier folder are not stored for this one.
+        Dim myReader As New System.IO.StreamReader(FileData, System.Text.Encoding.UTF8)
+        NombrePaciente = myReader.ReadLine()
+        IdPaciente = myReader.ReadLine()
+        NumeroDeAcceso = myReader.ReadLine()
+        FechaNacimiento = myReader.ReadLine()
+        TipoDeEstudio = myReader.ReadLine()
+        NombreDelMedico = myReader.ReadLine()
+        ObraSocial = myReader.ReadLine()
+        EdadDelPaciente = myReader.ReadLine()
+        FechaEstudio = myReader.ReadLine()
+        myReader.Close()
     End Sub
     Private Sub Marcar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
@@ -662,9 +650,8 @@ Public Class DBESTUDIOS
     ''' Same columns as LlenaGrid, ordered by FECHAEST with the newest first.
     ''' </summary>
     Private Sub OrdenarFechaEstudio()
-        Dim SGBD_OleDB As OdbcDataAdapter
+        Dim SGBD_Odbc As OdbcDataAdapter
         Dim DS As New DataSet
-        Dim DT As New DataTable
         Dim sSQL As String
 
         '    (1) INGRESAMOS LA CONSULTA...
@@ -672,10 +659,10 @@ Public Class DBESTUDIOS
         sSQL = " SELECT NOMBRE,EDAD,IDPACIENTE,NUMEROACCESO,FECHANAC,NOMBREMEDICO,OBRASOCIAL,TIPOESTUDIO,FECHAEST,ALMACEN,BORRAR FROM ESTUDIOS ORDER BY FECHAEST DESC"
 
 
-        SGBD_OleDB = New OdbcDataAdapter(sSQL, conn)
+        SGBD_Odbc = New OdbcDataAdapter(sSQL, conn)
         DS.Tables.Add("tabla")
         ' (3) EJECUTAMOS LA CONSULTA Y MOSTRAMOS LOS RESULTADOS...
-        SGBD_OleDB.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
+        SGBD_Odbc.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
         DataGridView1.DataSource = DS.Tables("tabla") 'Bind de la tabla con el Origen de Datos
 
         'EL TEXTO QUE HAY EN LA SEGUNDA LINEA ES EL NOMBRE DEL CAMPO EN LA BASE
@@ -705,9 +692,8 @@ Public Class DBESTUDIOS
 
     End Sub
     Private Sub LlenaGridFiltrado()
-        Dim SGBD_OleDB As OdbcDataAdapter
+        Dim SGBD_Odbc As OdbcDataAdapter
         Dim DS As New DataSet
-        Dim DT As New DataTable
         Dim sSQL As String
 
 
@@ -723,20 +709,20 @@ Public Class DBESTUDIOS
         sSQL = sSQL & "AND NUMEROACCESO LIKE ? "
         ' ODBC parameters bind by position, not by name. The AddWithValue calls below must stay
         ' in the same order as the ? marks in sSQL.
-        SGBD_OleDB = New OdbcDataAdapter(sSQL, conn)
+        SGBD_Odbc = New OdbcDataAdapter(sSQL, conn)
         ' Each filter is a prefix match: "GAR" becomes "GAR%" and matches "GARCIA". An empty box
         ' gives "%", which matches any non-NULL value. ListarDir never inserts NULL strings, so
         ' empty filters keep every row.
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@NOMBRE", Me.txtFiltroNombre.Text & "%")
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@NOMBREMEDICO", Me.txtFiltroNombreMedico.Text & "%")
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@OBRASOCIAL", Me.txtFiltroObraSocial.Text & "%")
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@TIPOESTUDIO", Me.txtFiltroTipoEstudio.Text & "%")
+        SGBD_Odbc.SelectCommand.Parameters.AddWithValue("@NOMBRE", Me.txtFiltroNombre.Text & "%")
+        SGBD_Odbc.SelectCommand.Parameters.AddWithValue("@NOMBREMEDICO", Me.txtFiltroNombreMedico.Text & "%")
+        SGBD_Odbc.SelectCommand.Parameters.AddWithValue("@OBRASOCIAL", Me.txtFiltroObraSocial.Text & "%")
+        SGBD_Odbc.SelectCommand.Parameters.AddWithValue("@TIPOESTUDIO", Me.txtFiltroTipoEstudio.Text & "%")
         ' PostgreSQL's LIKE takes the backslash as its escape character, so the path's own are doubled.
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@ALMACEN", Me.txtFiltroAlmacenamiento.Text.Replace("\", "\\") & "%")
-        SGBD_OleDB.SelectCommand.Parameters.AddWithValue("@NUMEROACCESO", Me.TextBoxFiltroAccessNumber.Text & "%")
+        SGBD_Odbc.SelectCommand.Parameters.AddWithValue("@ALMACEN", Me.txtFiltroAlmacenamiento.Text.Replace("\", "\\") & "%")
+        SGBD_Odbc.SelectCommand.Parameters.AddWithValue("@NUMEROACCESO", Me.TextBoxFiltroAccessNumber.Text & "%")
         DS.Tables.Add("tabla")
         ' (3) EJECUTAMOS LA CONSULTA Y MOSTRAMOS LOS RESULTADOS...
-        SGBD_OleDB.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
+        SGBD_Odbc.Fill(DS.Tables("tabla"))  'El name del Origen de Datos
         DataGridView1.DataSource = DS.Tables("tabla") 'Bind de la tabla con el Origen de Datos
 
         'EL TEXTO QUE HAY EN LA SEGUNDA LINEA ES EL NOMBRE DEL CAMPO EN LA BASE
